@@ -169,7 +169,7 @@ Partial Public Class Form1
         Me.lblInfo.Font = New System.Drawing.Font("Segoe Condensed", 9.0!, System.Drawing.FontStyle.Regular)
         Me.lblInfo.Location = New System.Drawing.Point(7, 156)
         Me.lblInfo.Name = "lblInfo"
-        Me.lblInfo.Size = New System.Drawing.Size(156, 14)
+        Me.lblInfo.Size = New System.Drawing.Size(156, 18)
         Me.lblInfo.Text = "Information"
         '
         'Form1

@@ -122,6 +122,7 @@ Partial Public Class Form1
         '
         'cboFrom
         '
+        Me.cboFrom.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboFrom.Location = New System.Drawing.Point(49, 61)
         Me.cboFrom.Name = "cboFrom"
         Me.cboFrom.Size = New System.Drawing.Size(110, 18)
@@ -129,6 +130,7 @@ Partial Public Class Form1
         '
         'cboTo
         '
+        Me.cboTo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboTo.Location = New System.Drawing.Point(49, 88)
         Me.cboTo.Name = "cboTo"
         Me.cboTo.Size = New System.Drawing.Size(110, 18)
@@ -144,6 +146,7 @@ Partial Public Class Form1
         '
         'cboCatalog
         '
+        Me.cboCatalog.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboCatalog.Location = New System.Drawing.Point(59, 32)
         Me.cboCatalog.Name = "cboCatalog"
         Me.cboCatalog.Size = New System.Drawing.Size(101, 24)

@@ -2032,9 +2032,9 @@ Public Class Form1
             Dim sLineCurrency As String = ""
             Dim stamp As String = sTmp.Substring(index2 + 5, (index3 - (index2 + 5)))
             Dim sOneCurrency As String = ""
-            m_sCurrencyDate = stamp
 
             Dim nSize As Integer = 0
+            Dim fExchange(25, 25) As Double
             Dim c1, c2, c3, c4 As Integer
             Dim token As String, v As String
 
@@ -2063,17 +2063,20 @@ Public Class Form1
                         Exit While
                     End If
                     sOneCurrency = v
-                    m_fCurrentExchange(j, c2) = Convert.ToDouble(sOneCurrency)
+                    fExchange(j, c2) = Convert.ToDouble(sOneCurrency)
                     c2 = c2 + 1
+                    nSize = nSize + 1
                     ' get currency from list
                     v = t2.nextToken()
                 End While
                 j = j + 1
                 token = t1.nextToken()
             End While
-            If (j <> 26 Or c2 <> 26) Then
+            If (j <> 26 Or nSize <> 26 * 26) Then
                 MessageBox.Show("Update exchange rate failed" & vbCrLf)
             Else
+                m_fCurrentExchange = fExchange
+                m_sCurrencyDate = stamp
                 MessageBox.Show("Updated exchange rate successfully" & vbCrLf)
                 lblInfo.Text = "Rate updated: " & m_sCurrencyDate
             End If

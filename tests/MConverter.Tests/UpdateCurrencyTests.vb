@@ -56,6 +56,9 @@ Public Class UpdateCurrencyTests
         ServeRates(dataFile)
         Assert.StartsWith("Update exchange rate failed", Update())
         File.Delete(dataFile)
+        Choose(m_form, "CURRENCY EXCHANGE", "US dollar", "Euro", "10")
+        Assert.Equal("= 7.70499 Euro", m_form.lblResutl2.Text)
+        Assert.Equal("Exchange Rate: 2007 Jan 25", m_form.lblInfo.Text)
     End Sub
 
 End Class

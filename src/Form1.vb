@@ -2080,6 +2080,8 @@ Public Class Form1
                 MessageBox.Show("Updated exchange rate successfully" & vbCrLf)
                 lblInfo.Text = "Rate updated: " & m_sCurrencyDate
             End If
+        Else
+            MessageBox.Show("Update exchange rate failed" & vbCrLf)
         End If
     End Sub
 
@@ -2124,9 +2126,11 @@ Public Class Form1
             setExchangeRate(sHTML)
 
             request.Abort()
-            response.Close()
 
         Catch ex As Exception
+            MessageBox.Show("Update exchange rate failed" & vbCrLf)
+        Finally
+            If Not response Is Nothing Then response.Close()
         End Try
         Cursor.Current = Cursors.Default
 

@@ -1152,7 +1152,7 @@ Public Class Form1
 
             subItemFromIndex = -1
             subItemToIndex = -1
-            For i = 0 To total
+            For i = 0 To total - 1
                 If (m_sAllSubItems(i) = sSubItemFrom) Then
                     subItemFromIndex = i
                     If (m_nAllSubItemsFormulaFromBase(i) > 0) Then
@@ -1164,7 +1164,7 @@ Public Class Form1
                 End If
             Next
 
-            For i = 0 To total
+            For i = 0 To total - 1
                 If (m_sAllSubItems(i) = sSubItemTo) Then
                     subItemToIndex = i
                     If (m_nAllSubItemsFormulaToBase(i) > 0) Then

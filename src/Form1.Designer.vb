@@ -26,7 +26,7 @@ Partial Public Class Form1
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-    Friend WithEvents lblResutl2 As System.Windows.Forms.Label
+    Friend WithEvents lblResult2 As System.Windows.Forms.Label
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItemUpdateCurrency As System.Windows.Forms.MenuItem
@@ -54,7 +54,7 @@ Partial Public Class Form1
         Me.lblResult = New System.Windows.Forms.Label
         Me.cboCatalog = New System.Windows.Forms.ComboBox
         Me.Label4 = New System.Windows.Forms.Label
-        Me.lblResutl2 = New System.Windows.Forms.Label
+        Me.lblResult2 = New System.Windows.Forms.Label
         Me.lblInfo = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
@@ -159,13 +159,13 @@ Partial Public Class Form1
         Me.Label4.Size = New System.Drawing.Size(50, 22)
         Me.Label4.Text = "Catalog"
         '
-        'lblResutl2
+        'lblResult2
         '
-        Me.lblResutl2.Location = New System.Drawing.Point(5, 133)
-        Me.lblResutl2.Name = "lblResutl2"
-        Me.lblResutl2.Size = New System.Drawing.Size(157, 18)
-        Me.lblResutl2.Text = "Result2"
-        Me.lblResutl2.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lblResult2.Location = New System.Drawing.Point(5, 133)
+        Me.lblResult2.Name = "lblResult2"
+        Me.lblResult2.Size = New System.Drawing.Size(157, 18)
+        Me.lblResult2.Text = "Result2"
+        Me.lblResult2.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'lblInfo
         '
@@ -182,7 +182,7 @@ Partial Public Class Form1
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(176, 180)
         Me.Controls.Add(Me.lblInfo)
-        Me.Controls.Add(Me.lblResutl2)
+        Me.Controls.Add(Me.lblResult2)
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.cboCatalog)
         Me.Controls.Add(Me.lblResult)

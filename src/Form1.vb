@@ -198,7 +198,7 @@ Public Class Form1
 
         Microsoft.WindowsCE.Forms.InputModeEditor.SetInputMode(Me.txtValue, Microsoft.WindowsCE.Forms.InputMode.Numeric)
         lblResult.Text = ""
-        lblResutl2.Text = ""
+        lblResult2.Text = ""
         lblInfo.Text = ""
 
         LoadDefaultRates()
@@ -1134,7 +1134,7 @@ Public Class Form1
         End Try
 
         lblResult.Text = s1
-        lblResutl2.Text = s2
+        lblResult2.Text = s2
     End Sub
 
 #Region " bottom function "

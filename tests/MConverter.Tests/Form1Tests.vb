@@ -40,7 +40,7 @@ Public Class Form1Tests
         Assert.Contains(Environment.MachineName, message)
         Choose(m_form, "LENGTH", "inch", "centimeter", "2")
         Assert.Equal("", m_form.lblResult.Text)
-        Assert.Equal("", m_form.lblResutl2.Text)
+        Assert.Equal("", m_form.lblResult2.Text)
     End Sub
 
     <Fact>
@@ -48,7 +48,7 @@ Public Class Form1Tests
         m_form = Start()
         Choose(m_form, "LENGTH", "inch", "centimeter", "2")
         Assert.Equal("2 inch", m_form.lblResult.Text)
-        Assert.Equal("= 5.08 centimeter", m_form.lblResutl2.Text)
+        Assert.Equal("= 5.08 centimeter", m_form.lblResult2.Text)
     End Sub
 
     <Theory>
@@ -57,7 +57,7 @@ Public Class Form1Tests
     Public Sub ConvertsTemperatureByFormula(ByVal unitFrom As String, ByVal unitTo As String, ByVal value As String, ByVal result As String)
         m_form = Start()
         Choose(m_form, "TEMPERATURE", unitFrom, unitTo, value)
-        Assert.Equal(result, m_form.lblResutl2.Text)
+        Assert.Equal(result, m_form.lblResult2.Text)
     End Sub
 
     <Theory>
@@ -66,7 +66,7 @@ Public Class Form1Tests
     Public Sub ConvertsFuelConsumptionByReciprocal(ByVal unitFrom As String, ByVal unitTo As String, ByVal value As String, ByVal result As String)
         m_form = Start()
         Choose(m_form, "FUEL CONSUMPTION", unitFrom, unitTo, value)
-        Assert.Equal(result, m_form.lblResutl2.Text)
+        Assert.Equal(result, m_form.lblResult2.Text)
     End Sub
 
     <Fact>
@@ -75,7 +75,7 @@ Public Class Form1Tests
         Choose(m_form, "CONSTANT", "PI", "CONSTANT", "2")
         Assert.False(m_form.cboTo.Enabled)
         Assert.Equal("2 PI", m_form.lblResult.Text)
-        Assert.Equal("= 6.28319", m_form.lblResutl2.Text)
+        Assert.Equal("= 6.28319", m_form.lblResult2.Text)
     End Sub
 
     <Fact>
@@ -83,7 +83,7 @@ Public Class Form1Tests
         m_form = Start()
         Choose(m_form, "CURRENCY EXCHANGE", "US dollar", "Euro", "10")
         Assert.Equal("Exchange Rate: 2007 Jan 25", m_form.lblInfo.Text)
-        Assert.Equal("= 7.70499 Euro", m_form.lblResutl2.Text)
+        Assert.Equal("= 7.70499 Euro", m_form.lblResult2.Text)
     End Sub
 
     <Fact>
@@ -92,7 +92,7 @@ Public Class Form1Tests
         Choose(m_form, "LENGTH", "inch", "centimeter", "2")
         m_form.MenuItem3.PerformClick()
         Assert.Equal("centimeter", m_form.cboFrom.Text)
-        Assert.Equal("= 0.7874 inch", m_form.lblResutl2.Text)
+        Assert.Equal("= 0.7874 inch", m_form.lblResult2.Text)
         Choose(m_form, "CONSTANT", "PI", "CONSTANT", "2")
         m_form.MenuItem3.PerformClick()
         Assert.Equal("PI", m_form.cboFrom.Text)

@@ -46,7 +46,7 @@ Public Class UpdateCurrencyTests
         Assert.StartsWith("Updated exchange rate successfully", Update())
         Assert.Matches("^Rate updated: \d{4} \w{3} \d{1,2}$", m_form.lblInfo.Text)
         Choose(m_form, "CURRENCY EXCHANGE", "Euro", "US dollar", "10")
-        Assert.Equal("= 10.86957 US dollar", m_form.lblResutl2.Text)
+        Assert.Equal("= 10.86957 US dollar", m_form.lblResult2.Text)
     End Sub
 
     <Fact>
@@ -57,7 +57,7 @@ Public Class UpdateCurrencyTests
         Assert.StartsWith("Update exchange rate failed", Update())
         File.Delete(dataFile)
         Choose(m_form, "CURRENCY EXCHANGE", "US dollar", "Euro", "10")
-        Assert.Equal("= 7.70499 Euro", m_form.lblResutl2.Text)
+        Assert.Equal("= 7.70499 Euro", m_form.lblResult2.Text)
         Assert.Equal("Exchange Rate: 2007 Jan 25", m_form.lblInfo.Text)
     End Sub
 

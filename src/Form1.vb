@@ -254,7 +254,7 @@ Public Class Form1
 
         'sCatalog must be in UpperCase
         If sCatalog = "LENGTH" Then
-            m_nSubItemCount = 19 + 0
+            m_nSubItemCount = 19
 
             ReDim m_sAllSubItems(m_nSubItemCount) ' Start from index=0
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -363,7 +363,7 @@ Public Class Form1
 
             '   End of Length factors
         ElseIf sCatalog = "AREA" Then
-            m_nSubItemCount = 10 + 0
+            m_nSubItemCount = 10
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -427,7 +427,7 @@ Public Class Form1
 
             '   End of Area factors
         ElseIf sCatalog = "VOLUME" Then
-            m_nSubItemCount = 21 + 0
+            m_nSubItemCount = 21
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -547,7 +547,7 @@ Public Class Form1
 
             '   End of Volume factors
         ElseIf sCatalog = "MASS" Then
-            m_nSubItemCount = 14 + 0
+            m_nSubItemCount = 14
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -631,7 +631,7 @@ Public Class Form1
 
             '   End of Mass factors
         ElseIf sCatalog = "POWER" Then
-            m_nSubItemCount = 8 + 0
+            m_nSubItemCount = 8
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -685,7 +685,7 @@ Public Class Form1
 
             ' End of POWER factors
         ElseIf sCatalog = "ANGLE" Then
-            m_nSubItemCount = 6 + 0
+            m_nSubItemCount = 6
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -730,7 +730,7 @@ Public Class Form1
 
             ' End of ANGLE factors
         ElseIf sCatalog = "SPEED" Then
-            m_nSubItemCount = 11 + 0
+            m_nSubItemCount = 11
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -799,7 +799,7 @@ Public Class Form1
 
             '   end of SPEED factors
         ElseIf sCatalog = "TEMPERATURE" Then
-            m_nSubItemCount = 1 + 0
+            m_nSubItemCount = 1
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -819,7 +819,7 @@ Public Class Form1
 
             '   end of Temperature factors
         ElseIf sCatalog = "FUEL CONSUMPTION" Then
-            m_nSubItemCount = 11 + 0
+            m_nSubItemCount = 11
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -890,7 +890,7 @@ Public Class Form1
 
 
         ElseIf sCatalog = "PRESSURE" Then
-            m_nSubItemCount = 7 + 0
+            m_nSubItemCount = 7
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -940,7 +940,7 @@ Public Class Form1
 
             '   end of PRESSURE factors
         ElseIf sCatalog = "DENSITY" Then
-            m_nSubItemCount = 11 + 0
+            m_nSubItemCount = 11
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -1009,7 +1009,7 @@ Public Class Form1
 
             '   end of DENSITY factors
         ElseIf sCatalog = "CONSTANT" Then
-            m_nSubItemCount = 5 + 0
+            m_nSubItemCount = 5
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)
@@ -1051,7 +1051,7 @@ Public Class Form1
             '   end of CONSTANT factors
         ElseIf sCatalog = "CURRENCY EXCHANGE" Then
 
-            m_nSubItemCount = 25 + 0
+            m_nSubItemCount = 25
 
             ReDim m_sAllSubItems(m_nSubItemCount)
             ReDim m_dAllSubItemsFactors(m_nSubItemCount)

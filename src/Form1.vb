@@ -176,19 +176,19 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ValidUsage()
 
-        m_sAllCatalogs(0) = New String("LENGTH")
-        m_sAllCatalogs(1) = New String("AREA")
-        m_sAllCatalogs(2) = New String("VOLUME")
-        m_sAllCatalogs(3) = New String("MASS")
-        m_sAllCatalogs(4) = New String("TEMPERATURE")
-        m_sAllCatalogs(5) = New String("SPEED")
-        m_sAllCatalogs(6) = New String("POWER")
-        m_sAllCatalogs(7) = New String("ANGLE")
-        m_sAllCatalogs(8) = New String("FUEL CONSUMPTION")
-        m_sAllCatalogs(9) = New String("PRESSURE")
-        m_sAllCatalogs(10) = New String("DENSITY")
-        m_sAllCatalogs(11) = New String("CONSTANT")
-        m_sAllCatalogs(12) = New String("CURRENCY EXCHANGE")
+        m_sAllCatalogs(0) = "LENGTH"
+        m_sAllCatalogs(1) = "AREA"
+        m_sAllCatalogs(2) = "VOLUME"
+        m_sAllCatalogs(3) = "MASS"
+        m_sAllCatalogs(4) = "TEMPERATURE"
+        m_sAllCatalogs(5) = "SPEED"
+        m_sAllCatalogs(6) = "POWER"
+        m_sAllCatalogs(7) = "ANGLE"
+        m_sAllCatalogs(8) = "FUEL CONSUMPTION"
+        m_sAllCatalogs(9) = "PRESSURE"
+        m_sAllCatalogs(10) = "DENSITY"
+        m_sAllCatalogs(11) = "CONSTANT"
+        m_sAllCatalogs(12) = "CURRENCY EXCHANGE"
 
         Dim i As Integer
 

@@ -2016,30 +2016,24 @@ Public Class Form1
     End Sub
 
     Private Sub setExchangeRate(ByVal sWeb As String)
-        Dim i As Integer
         Dim j As Integer
         Dim index1 As Integer
         Dim index2 As Integer
         Dim index3 As Integer
-        Dim sTmp As String
 
-        sTmp = sWeb
-        index1 = sTmp.IndexOf("start")
-        index2 = sTmp.IndexOf("stop")
-        index3 = sTmp.IndexOf("timestamp")
+        index1 = sWeb.IndexOf("start")
+        index2 = sWeb.IndexOf("stop")
+        index3 = sWeb.IndexOf("timestamp")
         If (index1 >= 0 And index2 > 1000 And index3 > (index2 + 6)) Then
-            Dim sAllCurrency As String = sTmp.Substring(index1 + 6, (index2 - (index1 + 6)))
-            Dim sLineCurrency As String = ""
-            Dim stamp As String = sTmp.Substring(index2 + 5, (index3 - (index2 + 5)))
-            Dim sOneCurrency As String = ""
+            Dim sAllCurrency As String = sWeb.Substring(index1 + 6, (index2 - (index1 + 6)))
+            Dim stamp As String = sWeb.Substring(index2 + 5, (index3 - (index2 + 5)))
 
             Dim nSize As Integer = 0
             Dim fExchange(25, 25) As Double
-            Dim c1, c2, c3, c4 As Integer
+            Dim c2 As Integer
             Dim token As String, v As String
 
             j = 0
-            c1 = 0
             Dim t1 As Tokenizer = New Tokenizer()
             t1.init(sAllCurrency)
             t1.setSeparator("^")
@@ -2048,22 +2042,19 @@ Public Class Form1
                 If j > 25 Then
                     Exit While
                 End If
-                sLineCurrency = token
                 c2 = 0
 
                 ' get currency list
                 Dim t2 As Tokenizer = New Tokenizer()
-                t2.init(sLineCurrency)
+                t2.init(token)
                 t2.setSeparator(",")
                 v = t2.nextToken()
-                c3 = Len(v)
 
                 While (Len(v) > 0)
                     If c2 > 25 Then
                         Exit While
                     End If
-                    sOneCurrency = v
-                    fExchange(j, c2) = Convert.ToDouble(sOneCurrency)
+                    fExchange(j, c2) = Convert.ToDouble(v)
                     c2 = c2 + 1
                     nSize = nSize + 1
                     ' get currency from list
@@ -2095,10 +2086,7 @@ Public Class Form1
         Dim request As HttpWebRequest
         Dim response As HttpWebResponse = Nothing
         Dim reader As StreamReader
-        Dim address As String
-        Dim data As StringBuilder
         Dim sHTML As String
-        Dim byteBuffer() As Byte
         Dim textEncoding As Encoding
 
         ' Create the web request.

@@ -207,29 +207,29 @@ Public Class Form1
         Dim nSavedCatalogIndex As Int32 = 0
         Dim nSavedFromBaseIndex As Int32 = 0
         Dim nSavedToBaseIndex As Int32 = 0
-        Dim sCount As String = "0"
+        Dim sSavedIndex As String = "0"
 
         Try
-            sCount = m_common.getStrRegSubKey(regMainKey, regNameCatalog, m_regPath)
-            If sCount.Length = 0 Then
-                sCount = "0"
+            sSavedIndex = m_common.getStrRegSubKey(regMainKey, regNameCatalog, m_regPath)
+            If sSavedIndex.Length = 0 Then
+                sSavedIndex = "0"
             End If
-            nSavedCatalogIndex = CType(sCount, Int32)
+            nSavedCatalogIndex = CType(sSavedIndex, Int32)
 
-            sCount = m_common.getStrRegSubKey(regMainKey, regNameUnitFROM, m_regPath)
-            If sCount.Length = 0 Then
-                sCount = "0"
+            sSavedIndex = m_common.getStrRegSubKey(regMainKey, regNameUnitFROM, m_regPath)
+            If sSavedIndex.Length = 0 Then
+                sSavedIndex = "0"
             End If
-            nSavedFromBaseIndex = CType(sCount, Int32)
+            nSavedFromBaseIndex = CType(sSavedIndex, Int32)
             If nSavedFromBaseIndex < 0 Then
                 nSavedFromBaseIndex = 0
             End If
 
-            sCount = m_common.getStrRegSubKey(regMainKey, regNameUnitTO, m_regPath)
-            If sCount.Length = 0 Then
-                sCount = "0"
+            sSavedIndex = m_common.getStrRegSubKey(regMainKey, regNameUnitTO, m_regPath)
+            If sSavedIndex.Length = 0 Then
+                sSavedIndex = "0"
             End If
-            nSavedToBaseIndex = CType(sCount, Int32)
+            nSavedToBaseIndex = CType(sSavedIndex, Int32)
             If nSavedToBaseIndex < 0 Then
                 nSavedToBaseIndex = 0
             End If
